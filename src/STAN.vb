@@ -62,9 +62,8 @@ Public Class STAN
 
         ElseIf speaktext = "read" Then
             Dim speak As New SpeechSynthesizer
-            ' SendKeys.Send does not wait for the focused window to copy, so the clipboard may
-            ' still hold earlier text when it is read.
-            SendKeys.Send("^c")
+            ' SendWait lets the focused window copy before the clipboard is read.
+            SendKeys.SendWait("^c")
             Dim Paste As String
             Paste = My.Computer.Clipboard.GetText
             speak.SpeakAsync(Paste)
@@ -142,9 +141,7 @@ Public Class STAN
             speak.SpeakAsync(Date.Today.ToString("dddd"))
 
         ElseIf speaktext = "hello stan" Then
-            ' Hours 0 to 4 match no branch, so "hello stan" gets no answer between midnight and 5
-            ' AM.
-            If Now.Hour >= 5 And Now.Hour < 12 Then
+            If Now.Hour >= 0 And Now.Hour < 12 Then
                 Dim speak As New SpeechSynthesizer
                 speak.SpeakAsync("good morning sir!")
             ElseIf Now.Hour >= 12 And Now.Hour < 18 Then
@@ -181,23 +178,22 @@ Public Class STAN
             Process.Start("http://www.wikipedia.com")
         ElseIf speaktext = "what's the time" Then
             Dim speak As New SpeechSynthesizer
-            ' No space is added after "its". The time follows the current culture's short pattern,
-            ' for example "3:45 PM".
-            speak.SpeakAsync("sir, its" + Date.Now.ToShortTimeString)
+            ' The time follows the current culture's short pattern, for example "3:45 PM".
+            speak.SpeakAsync("sir, its " + Date.Now.ToShortTimeString)
         ElseIf speaktext = "time" Then
             Dim speak As New SpeechSynthesizer
-            speak.SpeakAsync("sir, its" + Date.Now.ToShortTimeString)
+            speak.SpeakAsync("sir, its " + Date.Now.ToShortTimeString)
         ElseIf speaktext = "what's the date" Then
             Dim today As Date
             ' DateValue keeps only the date part of Now.
             today = DateValue(Now)
             Dim speak As New SpeechSynthesizer
-            speak.SpeakAsync("sir, today is" + today)
+            speak.SpeakAsync("sir, today is " + today)
         ElseIf speaktext = "date" Then
             Dim today As Date
             today = DateValue(Now)
             Dim speak As New SpeechSynthesizer
-            speak.SpeakAsync("sir, today is" + today)
+            speak.SpeakAsync("sir, today is " + today)
         ElseIf speaktext = "google" Then
             Dim speak As New SpeechSynthesizer
             speak.SpeakAsync("opening google sir")
@@ -210,7 +206,7 @@ Public Class STAN
 
         ElseIf speaktext = "task manager" Then
             ' Ctrl+Shift+Esc opens Task Manager from any window.
-            SendKeys.Send("^+{ESCAPE}")
+            SendKeys.Send("^+{ESC}")
 
 
         ElseIf speaktext = "maximize" Then

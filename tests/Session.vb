@@ -85,9 +85,9 @@ Public NotInheritable Class Session
         Return sent.ToArray()
     End Function
 
-    Public Sub Click(button As String)
-        Form.BeginInvoke(Sub() Form.Controls.OfType(Of Button).Single(Function(b) b.Text = button).PerformClick())
-    End Sub
+    Public Function Click(button As String) As IAsyncResult
+        Return Form.BeginInvoke(Sub() Form.Controls.OfType(Of Button).Single(Function(b) b.Text = button).PerformClick())
+    End Function
 
     Public Sub OnForm(action As Action)
         Form.Invoke(action)

@@ -32,7 +32,7 @@ Public Class StartTests
     <Fact>
     Public Sub AboutTheMakerShowsTheMessage()
         Using s As New Session()
-            s.Click("ABOUT THE MAKER")
+            Dim click = s.Click("ABOUT THE MAKER")
             Dim message As Object = Nothing
             SpinWait.SpinUntil(Function()
                                    s.OnForm(Sub()
@@ -44,7 +44,7 @@ Public Class StartTests
                                    Return message IsNot Nothing
                                End Function, 10000)
             Assert.Equal("Made By JOHN DOE A.K.A Mr. JD!", message)
-            Assert.Equal("yes sir?", s.Say("stan"))
+            Assert.True(click.AsyncWaitHandle.WaitOne(10000))
         End Using
     End Sub
 
