@@ -16,7 +16,7 @@ Namespace System.Speech.Recognition
 
         ''' <summary>The phrase as the grammar writes it, or Nothing; speech has no case.</summary>
         Friend Overridable Function Match(phrase As String) As String
-            Return phrases.FirstOrDefault(Function(p) String.Equals(p, phrase.Trim(), StringComparison.OrdinalIgnoreCase))
+            Return phrases.FirstOrDefault(Function(p) String.Equals(p, phrase, StringComparison.OrdinalIgnoreCase))
         End Function
     End Class
 
@@ -24,7 +24,7 @@ Namespace System.Speech.Recognition
         Inherits Grammar
 
         Friend Overrides Function Match(phrase As String) As String
-            Return If(phrase.Trim() = "", Nothing, phrase.Trim())
+            Return If(phrase = "", Nothing, phrase)
         End Function
     End Class
 
@@ -68,7 +68,7 @@ Namespace System.Speech.Recognition
         End Function
 
         Private Function Hear(phrase As String) As RecognitionResult
-            Dim text = grammars.Select(Function(g) g.Match(phrase)).FirstOrDefault(Function(t) t IsNot Nothing)
+            Dim text = grammars.Select(Function(g) g.Match(phrase.Trim())).FirstOrDefault(Function(t) t IsNot Nothing)
             If text Is Nothing Then Return Nothing
             Dim words = text.Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(w) New RecognizedWordUnit With {.Text = w})
             Return New RecognitionResult With {.Text = text, .Words = words.ToList().AsReadOnly()}
