@@ -68,7 +68,8 @@ Namespace System.Speech.Recognition
         End Function
 
         Private Function Hear(phrase As String) As RecognitionResult
-            Dim text = grammars.Select(Function(g) g.Match(phrase.Trim())).FirstOrDefault(Function(t) t IsNot Nothing)
+            Dim heard = phrase.Trim()
+            Dim text = grammars.Select(Function(g) g.Match(heard)).FirstOrDefault(Function(t) t IsNot Nothing)
             If text Is Nothing Then Return Nothing
             Dim words = text.Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(w) New RecognizedWordUnit With {.Text = w})
             Return New RecognitionResult With {.Text = text, .Words = words.ToList().AsReadOnly()}
