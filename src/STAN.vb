@@ -62,10 +62,18 @@ Public Class STAN
 
         ElseIf speaktext = "read" Then
             Dim speak As New SpeechSynthesizer
-            ' SendWait lets the focused window copy before the clipboard is read.
+            ' SendWait returns once the keys are sent, and the focused window copies after that, so
+            ' the clipboard is read again until it changes, for a second at most, as the copy may
+            ' leave it as it was.
+            Dim before As String = My.Computer.Clipboard.GetText
             SendKeys.SendWait("^c")
             Dim Paste As String
             Paste = My.Computer.Clipboard.GetText
+            For i = 1 To 20
+                If Paste <> before Then Exit For
+                Threading.Thread.Sleep(50)
+                Paste = My.Computer.Clipboard.GetText
+            Next
             speak.SpeakAsync(Paste)
             Paste = ""
 
@@ -103,15 +111,18 @@ Public Class STAN
             rec.LoadGrammar(dict)
             ' Recognize blocks this handler until one dictated phrase ends or the engine gives up.
             Dim result As RecognitionResult = rec.Recognize
-            Dim str1 As String
+            rec.Dispose()
+            ' Recognize gives Nothing when no words were heard, and then no search opens.
+            If result Is Nothing Then Return
+            Dim str1 As String = ""
             Dim str2 As String
-            ' Each word opens its own search. Saying "red apples" opens one page for "red" and
-            ' another for "apples".
+            ' The words are joined with "+" into one query, so saying "red apples" opens a single
+            ' search page for both.
             For Each w As RecognizedWordUnit In result.Words
-                str1 = w.Text
-                str2 = str + str1
-                Process.Start(str2)
+                str1 = If(str1 = "", w.Text, str1 + "+" + w.Text)
             Next
+            str2 = str + str1
+            Process.Start(str2)
 
 
         ElseIf speaktext = "search on ve media" Then
@@ -126,15 +137,16 @@ Public Class STAN
             rec.SetInputToDefaultAudioDevice()
             rec.LoadGrammar(dict)
             Dim result As RecognitionResult = rec.Recognize
-            Dim str13 As String
+            rec.Dispose()
+            If result Is Nothing Then Return
+            Dim str13 As String = ""
             Dim str14 As String
             For Each w As RecognizedWordUnit In result.Words
-                str13 = w.Text
-                ' The word goes between the search prefix and the fixed suffix, giving one page
-                ' per word.
-                str14 = str11 + str13 + str12
-                Process.Start(str14)
+                str13 = If(str13 = "", w.Text, str13 + "+" + w.Text)
             Next
+            ' The words go between the search prefix and the fixed suffix, giving one page.
+            str14 = str11 + str13 + str12
+            Process.Start(str14)
 
         ElseIf speaktext = "what's the day" Then
             Dim speak As New SpeechSynthesizer
@@ -392,7 +404,8 @@ Public Class STAN
         ElseIf speaktext = "recycle bin" Then
             Dim speak As New SpeechSynthesizer
             speak.SpeakAsync("opening recycle bin sir!")
-            Process.Start("C:\$Recycle.Bin\S-1-5-21-2109650112-117685341-2032601681-1000")
+            ' The shell's own name for the bin opens it for whoever is signed in, on any machine.
+            Process.Start("explorer.exe", "shell:RecycleBinFolder")
         ElseIf speaktext = "stan" Then
             Dim speak As New SpeechSynthesizer
             speak.SpeakAsync("yes sir?")
@@ -401,7 +414,8 @@ Public Class STAN
             Dim p As String
             p = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Google\Chrome")
 
-            Dim EXEs = My.Computer.FileSystem.GetFiles(p, FileIO.SearchOption.SearchAllSubDirectories, "chrome.exe")
+            ' GetFiles throws when the folder is missing, and then no chrome.exe is found.
+            Dim EXEs = If(IO.Directory.Exists(p), My.Computer.FileSystem.GetFiles(p, FileIO.SearchOption.SearchAllSubDirectories, "chrome.exe").ToArray(), New String() {})
 
             ' Chrome is looked for only under the per-user LocalApplicationData folder, while the
             ' launch goes by the name chrome.exe.
@@ -416,7 +430,8 @@ Public Class STAN
             Dim p As String
             p = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Google\Chrome")
 
-            Dim EXEs = My.Computer.FileSystem.GetFiles(p, FileIO.SearchOption.SearchAllSubDirectories, "chrome.exe")
+            ' GetFiles throws when the folder is missing, and then no chrome.exe is found.
+            Dim EXEs = If(IO.Directory.Exists(p), My.Computer.FileSystem.GetFiles(p, FileIO.SearchOption.SearchAllSubDirectories, "chrome.exe").ToArray(), New String() {})
 
             If EXEs.Count > 0 Then
                 System.Diagnostics.Process.Start("chrome.exe")

@@ -73,10 +73,9 @@ Public Class VoiceTests
     End Sub
 
     <Fact>
-    Public Sub DictatedSearchOpensOnePageAWord()
-        Dim pages = {"https://www.google.co.in/#q=red", "https://www.google.co.in/#q=apples",
-                     "http://en.wikipedia.org/w/index.php?search=blue&title=Special%3ASearch&go=Go",
-                     "http://en.wikipedia.org/w/index.php?search=whales&title=Special%3ASearch&go=Go"}
+    Public Sub DictatedSearchOpensOnePage()
+        Dim pages = {"https://www.google.co.in/#q=red+apples",
+                     "http://en.wikipedia.org/w/index.php?search=blue+whales&title=Special%3ASearch&go=Go"}
         For Each page In pages
             Record(page, "")
         Next
@@ -135,18 +134,20 @@ Public Class VoiceTests
     <Fact>
     Public Sub OpenAProgram()
         Record("notepad")
+        Record("explorer.exe")
         Assert.Equal({"opening notepad sir", "opening wordpad sir!", "opening MS paint sir!", "opening calculator sir!",
                       "opening sticky notes sir!", "opening command prompt sir!", "opening free cell sir!", "opening hearts sir!",
                       "opening Minesweeper sir!", "opening Solitaire sir!", "opening Spider Solitaire sir!",
                       "opening recycle bin sir!", "opening my computer, sir", "opening my computer, sir"},
                      s.Hear("notepad", "ms word", "ms paint", "cal c", "sticky notes", "CMD", "free cell", "hearts",
                             "Minesweeper", "Solitaire", "Spider Solitaire", "recycle bin", "my computer", "list my drives"))
-        AssertStarted("notepad")
+        AssertStarted("notepad", "explorer.exe shell:RecycleBinFolder")
     End Sub
 
     <Fact>
     Public Sub ChromeStartsWhenInstalled()
         Dim chrome = Path.Combine(folder, "Google", "Chrome")
+        Assert.Equal({"sir, google chrome is either not installed or not there!"}, s.Hear("chrome"))
         Directory.CreateDirectory(Path.Combine(chrome, "Application"))
         Assert.Equal({"sir, google chrome is either not installed or not there!"}, s.Hear("chrome"))
         File.WriteAllText(Path.Combine(chrome, "Application", "chrome.exe"), "")

@@ -47,6 +47,7 @@ Namespace System.Speech.Recognition
     End Class
 
     Public Class SpeechRecognitionEngine
+        Implements IDisposable
         Private ReadOnly grammars As New List(Of Grammar)
         Private microphone As IO.TextReader
 
@@ -55,6 +56,11 @@ Namespace System.Speech.Recognition
 
         Public Sub SetInputToDefaultAudioDevice()
             microphone = Console.In
+        End Sub
+
+        ''' <summary>Lets go of the microphone.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+            microphone = Nothing
         End Sub
 
         Public Sub LoadGrammar(grammar As Grammar)
