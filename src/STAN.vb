@@ -20,18 +20,18 @@ Public Class STAN
     End Sub
     Private Sub Button2_Click(sender As System.Object, e As System.EventArgs)
     End Sub
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim q As New SpeechSynthesizer
+    Private Sub STAN_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim speak As New SpeechSynthesizer
         ' SpeakAsync returns at once, so the greeting plays while the engine is being set up.
-        q.SpeakAsync("hello! Now i am ready to listen to your commands")
+        speak.SpeakAsync("hello! Now i am ready to listen to your commands")
         reco.SetInputToDefaultAudioDevice()
         Dim gd As New System.Speech.Recognition.SrgsGrammar.SrgsDocument
         Dim r As New System.Speech.Recognition.SrgsGrammar.SrgsRule("color")
         ' Each phrase here must match an If branch below character for character, because the =
         ' comparison is case-sensitive. Letters and digits use spoken forms: "kay", "el", "pee",
         ' "tea" and "zed" type k, l, p, t and z, and "to" and "ate" type 2 and 8.
-        Dim sett As New System.Speech.Recognition.SrgsGrammar.SrgsOneOf(New String() {"thank you", "read", "shutdown", "restart", "abort", "search on google", "search on ve media", "what's the day", "hello stan", "visible", "those", "laws", "exit", "VE media", "time", "cut", "what's the time", "time", "what's the date", "date", "google", "task manager", "new folder", "minimize", "maximize", "TAB", "copy", "paste", "select all", "search", "delete", "rename", "space", "up", "down", "left", "right", "enter", "backspace", "start typing", "a", "b", "c", "d", "e", "f", "g", "h", "i", "j", "kay", "el", "m", "n", "o", "pee", "q", "r", "s", "tea", "u", "v", "w", "x", "y", "zed", "0", "1", "to", "3", "4", "5", "6", "7", "ate", "9", "close", "flip", "ms word", "Spider Solitaire", "notepad", "Solitaire", "Minesweeper", "hearts", "free cell", "sticky notes", "cal c", "ms paint", "stan", "CMD", "chrome", "recycle bin", "google chrome", "my computer", "list my drives"})
-        r.Add(sett)
+        Dim commands As New System.Speech.Recognition.SrgsGrammar.SrgsOneOf(New String() {"thank you", "read", "shutdown", "restart", "abort", "search on google", "search on ve media", "what's the day", "hello stan", "visible", "those", "laws", "exit", "VE media", "time", "cut", "what's the time", "time", "what's the date", "date", "google", "task manager", "new folder", "minimize", "maximize", "TAB", "copy", "paste", "select all", "search", "delete", "rename", "space", "up", "down", "left", "right", "enter", "backspace", "start typing", "a", "b", "c", "d", "e", "f", "g", "h", "i", "j", "kay", "el", "m", "n", "o", "pee", "q", "r", "s", "tea", "u", "v", "w", "x", "y", "zed", "0", "1", "to", "3", "4", "5", "6", "7", "ate", "9", "close", "flip", "ms word", "Spider Solitaire", "notepad", "Solitaire", "Minesweeper", "hearts", "free cell", "sticky notes", "cal c", "ms paint", "stan", "CMD", "chrome", "recycle bin", "google chrome", "my computer", "list my drives"})
+        r.Add(commands)
         gd.Rules.Add(r)
         ' The Grammar is built from the root rule, so the phrase list is only active through it.
         gd.Root = r
@@ -101,8 +101,8 @@ Public Class STAN
 
 
         ElseIf speaktext = "search on google" Then
-            Dim str As String
-            str = "https://www.google.co.in/#q="
+            Dim searchUrl As String
+            searchUrl = "https://www.google.co.in/#q="
             Dim speak As New SpeechSynthesizer
             speak.SpeakAsync("SIR, WHAT CAN I SEARCH on google?")
             Dim rec As New SpeechRecognitionEngine()
@@ -114,22 +114,22 @@ Public Class STAN
             rec.Dispose()
             ' Recognize gives Nothing when no words were heard, and then no search opens.
             If result Is Nothing Then Return
-            Dim str1 As String = ""
-            Dim str2 As String
+            Dim query As String = ""
+            Dim url As String
             ' The words are joined with "+" into one query, so saying "red apples" opens a single
             ' search page for both.
             For Each w As RecognizedWordUnit In result.Words
-                str1 = If(str1 = "", w.Text, str1 + "+" + w.Text)
+                query = If(query = "", w.Text, query + "+" + w.Text)
             Next
-            str2 = str + str1
-            Process.Start(str2)
+            url = searchUrl + query
+            Process.Start(url)
 
 
         ElseIf speaktext = "search on ve media" Then
-            Dim str11 As String
-            str11 = "http://en.wikipedia.org/w/index.php?search="
-            Dim str12 As String
-            str12 = "&title=Special%3ASearch&go=Go"
+            Dim searchUrl As String
+            searchUrl = "http://en.wikipedia.org/w/index.php?search="
+            Dim searchSuffix As String
+            searchSuffix = "&title=Special%3ASearch&go=Go"
             Dim speak As New SpeechSynthesizer
             speak.SpeakAsync("SIR, WHAT CAN I SEARCH on wikipedia?")
             Dim rec As New SpeechRecognitionEngine()
@@ -139,14 +139,14 @@ Public Class STAN
             Dim result As RecognitionResult = rec.Recognize
             rec.Dispose()
             If result Is Nothing Then Return
-            Dim str13 As String = ""
-            Dim str14 As String
+            Dim query As String = ""
+            Dim url As String
             For Each w As RecognizedWordUnit In result.Words
-                str13 = If(str13 = "", w.Text, str13 + "+" + w.Text)
+                query = If(query = "", w.Text, query + "+" + w.Text)
             Next
             ' The words go between the search prefix and the fixed suffix, giving one page.
-            str14 = str11 + str13 + str12
-            Process.Start(str14)
+            url = searchUrl + query + searchSuffix
+            Process.Start(url)
 
         ElseIf speaktext = "what's the day" Then
             Dim speak As New SpeechSynthesizer
