@@ -75,7 +75,6 @@ Public Class STAN
                 Paste = My.Computer.Clipboard.GetText
             Next
             speak.SpeakAsync(Paste)
-            Paste = ""
 
 
         ElseIf speaktext = "restart" Then
@@ -115,14 +114,12 @@ Public Class STAN
             ' Recognize gives Nothing when no words were heard, and then no search opens.
             If result Is Nothing Then Return
             Dim query As String = ""
-            Dim url As String
             ' The words are joined with "+" into one query, so saying "red apples" opens a single
             ' search page for both.
             For Each w As RecognizedWordUnit In result.Words
                 query = If(query = "", w.Text, query + "+" + w.Text)
             Next
-            url = searchUrl + query
-            Process.Start(url)
+            Process.Start(searchUrl + query)
 
 
         ElseIf speaktext = "search on ve media" Then
@@ -140,13 +137,11 @@ Public Class STAN
             rec.Dispose()
             If result Is Nothing Then Return
             Dim query As String = ""
-            Dim url As String
             For Each w As RecognizedWordUnit In result.Words
                 query = If(query = "", w.Text, query + "+" + w.Text)
             Next
             ' The words go between the search prefix and the fixed suffix, giving one page.
-            url = searchUrl + query + searchSuffix
-            Process.Start(url)
+            Process.Start(searchUrl + query + searchSuffix)
 
         ElseIf speaktext = "what's the day" Then
             Dim speak As New SpeechSynthesizer
@@ -346,14 +341,10 @@ Public Class STAN
         ElseIf speaktext = "0" Then
             SendKeys.Send("0")
         ElseIf speaktext = "flip" Then
-            Dim Flip As Integer
-            Flip = 1
-            ' Flip is local and set to 1 on every command, so this always sends %{TAB 1}: Alt held
-            ' while Tab is pressed once.
-            SendKeys.Send("%{TAB " & Flip & "}")
+            ' Alt+Tab switches to the window used before this one.
+            SendKeys.Send("%{TAB}")
             Dim speak As New SpeechSynthesizer
             speak.SpeakAsync("flipped sir")
-            Flip += 1
 
         ElseIf speaktext = "notepad" Then
             Dim speak As New SpeechSynthesizer
@@ -470,7 +461,6 @@ Public Class STAN
         rec.LoadGrammar(dict)
         result = rec.Recognize
         For Each w As RecognizedWordUnit In result.Words
-            Dim Speech As New SpeechSynthesizer
             MsgBox(w.Text)
         Next
     End Sub

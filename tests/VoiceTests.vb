@@ -107,7 +107,7 @@ Public Class VoiceTests
         Dim keys = {"new folder", "^+n", "task manager", "^+{ESC}", "maximize", "%+ +x", "minimize", "%+ +n",
                     "cut", "^x", "copy", "^c", "paste", "^v", "select all", "^a", "rename", "{F2}", "delete", "{DELETE}",
                     "enter", "{ENTER}", "up", "{UP}", "down", "{DOWN}", "left", "{LEFT}", "right", "{RIGHT}",
-                    "backspace", "{BACKSPACE}", "space", " ", "search", "{F3}", "flip", "%{TAB 1}"}
+                    "backspace", "{BACKSPACE}", "space", " ", "search", "{F3}", "flip", "%{TAB}"}
         For i = 0 To keys.Length - 1 Step 2
             Dim replies = s.Hear(keys(i))
             Assert.Equal(s.KeysOf(keys(i + 1)), s.KeysSent)
