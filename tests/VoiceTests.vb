@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Threading
 
 ''' <summary>
-''' Each voice job through the running form. What a job starts is recorded, never run: programs by
+''' Each voice command through the running form. What a command starts is recorded, never run: programs by
 ''' scripts first on PATH, web addresses by scripts at that relative path in the working folder.
 ''' </summary>
 Public Class VoiceTests
